@@ -344,7 +344,7 @@ Module modH0315MH
             End If
 
             If obj.mudtSYSTM(0).mintSIDENGYO > 0 Then
-                gintMAX仕入伝票行 = obj.mudtSYSTM(0).mintIDDENGYO
+                gintMAX仕入伝票行 = obj.mudtSYSTM(0).mintSIDENGYO
             End If
 
         End If
