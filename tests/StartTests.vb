@@ -1,0 +1,39 @@
+Imports System.IO
+
+Public Class StartTests
+    <Fact>
+    Public Sub Start_ShowsStaffKeysAndMasters()
+        OnUI(Sub()
+                 Dim frm = StartForm()
+                 Try
+                     Assert.Equal({"1", "山田 太郎"}, {frm.CntHP.mcntHP_NAME(8), frm.CntHP.mcntHP_NAME(9)})
+                     Assert.True(frm.CntFP.mcntFPintF_FUNC(1) AndAlso frm.CntFP.mcntFPintF_FUNC(3))
+                     Assert.False(frm.CntFP.mcntFPintF_FUNC(5) OrElse frm.CntFP.mcntFPintF_FUNC(12))
+                     Assert.Equal({"1 山田 太郎", "2 佐藤 花子"}, frm.cboTanto.Items.Cast(Of String)())
+                     Assert.Equal(50, gintMAX仕入伝票行)
+                     Assert.Same(frm.txtSDate, frm.ActiveControl)
+                     Assert.Empty(Messages)
+                 Finally
+                     frm.Close()
+                 End Try
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F1_ClosesAndWritesStaffBack()
+        Dim strIni As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "共通設定.xml")
+        Dim strSaved As String = File.ReadAllText(strIni)
+        Try
+            OnUI(Sub()
+                     Dim frm = StartForm()
+                     PressKey(frm, Keys.F1)
+                     Pump()
+                     Assert.True(frm.IsDisposed)
+                 End Sub)
+            ' Staff 1's level in TANTO is 1; the file started with 0.
+            Assert.Contains("<Xml担当Level>1</Xml担当Level>", File.ReadAllText(strIni))
+        Finally
+            File.WriteAllText(strIni, strSaved)
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,116 @@
+' Test helper: runs the program's form on one UI thread, answers its modal dialogs, reloads the
+' sample database.
+Imports System.IO
+Imports System.Reflection
+Imports System.Threading
+Imports MySqlConnector
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Module TestUI
+    Private mctlUI As Control
+    ''' <summary>What the next modal dialogs get, in order; an unexpected one is cancelled.</summary>
+    Public ReadOnly Answers As New Queue(Of Action(Of Form))
+    ''' <summary>The text of every message box shown.</summary>
+    Public ReadOnly Messages As New List(Of String)
+
+    ''' <summary>Runs act on the UI thread (started on first use) and rethrows what it threw.</summary>
+    Public Sub OnUI(ByVal act As Action)
+        If mctlUI Is Nothing Then
+            Dim evt As New ManualResetEvent(False)
+            Dim thd As New Thread(Sub()
+                                      mctlUI = New Control
+                                      mctlUI.CreateControl()
+                                      Dim tmr As New Windows.Forms.Timer With {.Interval = 50}
+                                      AddHandler tmr.Tick, AddressOf subAnswer
+                                      tmr.Start()
+                                      evt.Set()
+                                      Application.Run()
+                                  End Sub) With {.IsBackground = True}
+            thd.SetApartmentState(ApartmentState.STA)
+            thd.Start()
+            evt.WaitOne()
+        End If
+        Dim exc As Exception = Nothing
+        mctlUI.Invoke(Sub()
+                          Try
+                              act()
+                          Catch ex As Exception
+                              exc = ex
+                          End Try
+                      End Sub)
+        If exc IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(exc).Throw()
+    End Sub
+
+    Private Sub subAnswer(sender As Object, e As EventArgs)
+        For Each frm As Form In Application.OpenForms
+            If frm.Visible AndAlso frm.Modal AndAlso frm.Tag IsNot "answered" Then
+                frm.Tag = "answered"
+                Dim fld As FieldInfo = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                If fld IsNot Nothing Then Messages.Add(CStr(fld.GetValue(frm)))
+                If Answers.Count > 0 Then Answers.Dequeue()(frm) Else frm.DialogResult = DialogResult.Cancel
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>An answer: close the dialog with dlg.</summary>
+    Public Function Reply(ByVal dlg As DialogResult) As Action(Of Form)
+        Return Sub(frm) frm.DialogResult = dlg
+    End Function
+
+    ''' <summary>Lets the form process its pending messages for intMs milliseconds.</summary>
+    Public Sub Pump(Optional ByVal intMs As Integer = 300)
+        Dim dtmEnd As DateTime = Now.AddMilliseconds(intMs)
+        Do While Now < dtmEnd
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>A folder of the source tree (db, …), found upward from the test's folder.</summary>
+    Public Function RepoPath(ByVal strName As String) As String
+        Dim strDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(strDir, strName))
+            strDir = Path.GetDirectoryName(strDir.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Return Path.Combine(strDir, strName)
+    End Function
+
+    ''' <summary>Runs SQL against the sample database (the program's own connection string).</summary>
+    Public Function Sql(ByVal strSQL As String) As DataTable
+        Dim dtb As New DataTable
+        Dim ini As New clsCommDB.mclsCommDB With {.mstrPATH = AppDomain.CurrentDomain.BaseDirectory}
+        ini.pfc共通開始(Nothing)
+        Using cnn As New MySqlConnection(ini.Xml初期設定.Xmlオラクル & ";AllowUserVariables=true"), da As New MySqlDataAdapter(strSQL, cnn)
+            da.Fill(dtb)
+        End Using
+        Return dtb
+    End Function
+
+    ''' <summary>Reloads the sample database.</summary>
+    Public Sub ResetDB()
+        Sql(File.ReadAllText(Path.Combine(RepoPath("db"), "schema.sql")) & File.ReadAllText(Path.Combine(RepoPath("db"), "data.sql")))
+    End Sub
+
+    ''' <summary>A private member of the program (a handler, a field) by name.</summary>
+    Public Function Invoke(ByVal obj As Object, ByVal strName As String, ParamArray args() As Object) As Object
+        Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(obj, args)
+    End Function
+
+    ''' <summary>Starts the program's form as the program shows it, after a fresh database.</summary>
+    Public Function StartForm() As frmH0315MH
+        ResetDB()
+        Messages.Clear()
+        Answers.Clear()
+        Dim frm As New frmH0315MH
+        frm.Show()
+        Pump(800)
+        Return frm
+    End Function
+
+    ''' <summary>Presses a key on the form (function keys go through the key bar as the program's KeyDown does).</summary>
+    Public Sub PressKey(ByVal ctl As Control, ByVal key As Keys)
+        Invoke(ctl, "OnKeyDown", New KeyEventArgs(key))
+    End Sub
+End Module
