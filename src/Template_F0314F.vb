@@ -12,14 +12,14 @@ Public Class Template_F0314F
 
     Public TENPO As New NumericUpDownCell With {.Name = "TENPO", .HeaderText = "店", .Width = 32, .Maximum = 99999}
     Public JAN As New TextBoxCell With {.Name = "JAN", .HeaderText = "JAN", .Width = 96}
-    Public JAN_NM As New TextBoxCell With {.Name = "JAN_NM", .HeaderText = "商品名", .Width = 96}
+    Public JAN_NM As New TextBoxCell With {.Name = "JAN_NM", .HeaderText = "商品名", .Width = 90}
     Public BUMON As New NumericUpDownCell With {.Name = "BUMON", .HeaderText = "部門", .Width = 32, .Maximum = 9999}
     Public HINBAN As New TextBoxCell With {.Name = "HINBAN", .HeaderText = "品番", .Width = 52}
     Public COLOR As New TextBoxCell With {.Name = "COLOR", .HeaderText = "カラー", .Width = 44}
     Public SSIZE As New TextBoxCell With {.Name = "SSIZE", .HeaderText = "サイズ", .Width = 36}
     Public ZKOSU As New NumericUpDownCell With {.Name = "ZKOSU", .HeaderText = "在庫", .Width = 36, .Minimum = -99999, .Maximum = 99999}
     Public KOSU As New NumericUpDownCell With {.Name = "KOSU", .HeaderText = "数量", .Width = 44, .Editable = True, .Minimum = -99999, .Maximum = 99999}
-    Public DKIN_OLD As New NumericUpDownCell With {.Name = "DKIN_OLD", .HeaderText = "旧原単価", .Width = 54, .DecimalPlaces = 2, .Maximum = 9999999}
+    Public DKIN_OLD As New NumericUpDownCell With {.Name = "DKIN_OLD", .HeaderText = "旧原単価", .Width = 60, .DecimalPlaces = 2, .Maximum = 9999999}
     Public DKIN_NEW As New NumericUpDownCell With {.Name = "DKIN_NEW", .HeaderText = "新原単価", .Width = 56, .Editable = True, .DecimalPlaces = 2, .Maximum = 9999999}
     Public DKEI_NEW As New NumericUpDownCell With {.Name = "DKEI_NEW", .HeaderText = "新原価計", .Width = 56, .DecimalPlaces = 2, .Minimum = -999999999, .Maximum = 999999999}
     Public NEBIKI_D As New NumericUpDownCell With {.Name = "NEBIKI_D", .HeaderText = "原価値引", .Width = 52, .DecimalPlaces = 2, .Minimum = -999999999, .Maximum = 999999999}

@@ -151,8 +151,9 @@ Namespace GrapeCity.Win.MultiRow
             End Get
         End Property
         Public Overrides Sub InitializeEditingControl(rowIndex As Integer, initialFormattedValue As Object, dataGridViewCellStyle As DataGridViewCellStyle)
-            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
             Dim ctl As NumericUpDownEditingControl = CType(DataGridView.EditingControl, NumericUpDownEditingControl)
+            ctl.EditingControlDataGridView = DataGridView
+            ctl.EditingControlRowIndex = rowIndex
             ctl.DecimalPlaces = Owner.DecimalPlaces
             ctl.Minimum = Owner.Minimum
             ctl.Maximum = Owner.Maximum
@@ -160,6 +161,7 @@ Namespace GrapeCity.Win.MultiRow
             Dim dec As Decimal = 0D
             If Value IsNot Nothing AndAlso Not IsDBNull(Value) Then dec = CDec(Value)
             ctl.Value = Math.Min(Math.Max(dec, ctl.Minimum), ctl.Maximum)
+            ctl.mblnFresh = True
         End Sub
     End Class
 
@@ -174,7 +176,7 @@ Namespace GrapeCity.Win.MultiRow
 
         Public Property EditingControlFormattedValue As Object Implements IDataGridViewEditingControl.EditingControlFormattedValue
             Get
-                Return Text
+                Return GetEditingControlFormattedValue(DataGridViewDataErrorContexts.Formatting)
             End Get
             Set(value As Object)
                 Text = CStr(value)
@@ -206,12 +208,23 @@ Namespace GrapeCity.Win.MultiRow
             Return Not dataGridViewWantsInputKey
         End Function
 
+        ''' <summary>The typed number, without thousands separators, so the cell can parse it back.</summary>
         Public Function GetEditingControlFormattedValue(context As DataGridViewDataErrorContexts) As Object Implements IDataGridViewEditingControl.GetEditingControlFormattedValue
-            Return Text
+            ValidateEditText()
+            Return Value.ToString()
         End Function
 
         Public Sub PrepareEditingControlForEdit(selectAll As Boolean) Implements IDataGridViewEditingControl.PrepareEditingControlForEdit
             If selectAll Then [Select](0, Text.Length)
+        End Sub
+
+        ''' <summary>Set when an edit starts: the first key typed replaces the whole number.</summary>
+        Friend mblnFresh As Boolean
+
+        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+            If mblnFresh Then [Select](0, Text.Length)
+            mblnFresh = False
+            MyBase.OnKeyPress(e)
         End Sub
 
         Protected Overrides Sub OnTextChanged(e As EventArgs)
