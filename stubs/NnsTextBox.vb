@@ -36,9 +36,19 @@ Namespace NnsTextBox
         Public Property NnsSelAll As Boolean = True
         Public Property Nnsﾏｲﾅｽ As Boolean
 
+        ''' <summary>Set on entry, so a click that brings the focus selects all too.</summary>
+        Private mblnEntered As Boolean
+
         Protected Overrides Sub OnEnter(ByVal e As EventArgs)
             MyBase.OnEnter(e)
             If NnsSelAll Then SelectAll()
+            mblnEntered = NnsSelAll
+        End Sub
+
+        Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            If mblnEntered AndAlso SelectionLength = 0 Then SelectAll()
+            mblnEntered = False
         End Sub
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)

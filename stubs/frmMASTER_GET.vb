@@ -85,10 +85,15 @@ Namespace frmMASTER_GET
             Next
             mbtnFind.Visible = mblnInCond1_Flag
             mdgvList.SetBounds(8, If(mblnInCond1_Flag, 68, 8), ClientSize.Width - 16, ClientSize.Height - If(mblnInCond1_Flag, 112, 52))
-            subList()
-            ActiveControl = mdgvList
             Return MyBase.ShowDialog()
         End Function
+
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Not Visible Then Exit Sub
+            subList()
+            ActiveControl = mdgvList
+        End Sub
 
         ''' <summary>Lists code and name of the master, within the range of condition 1 when it is shown.</summary>
         Private Sub subList()

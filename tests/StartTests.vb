@@ -21,19 +21,13 @@ Public Class StartTests
 
     <Fact>
     Public Sub F1_ClosesAndWritesStaffBack()
-        Dim strIni As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "共通設定.xml")
-        Dim strSaved As String = File.ReadAllText(strIni)
-        Try
-            OnUI(Sub()
-                     Dim frm = StartForm()
-                     PressKey(frm, Keys.F1)
-                     Pump()
-                     Assert.True(frm.IsDisposed)
-                 End Sub)
-            ' Staff 1's level in TANTO is 1; the file started with 0.
-            Assert.Contains("<Xml担当Level>1</Xml担当Level>", File.ReadAllText(strIni))
-        Finally
-            File.WriteAllText(strIni, strSaved)
-        End Try
+        OnUI(Sub()
+                 Dim frm = StartForm()
+                 PressKey(frm, Keys.F1)
+                 Pump()
+                 Assert.True(frm.IsDisposed)
+             End Sub)
+        ' Staff 1's level in TANTO is 1; the file started with 0.
+        Assert.Contains("<Xml担当Level>1</Xml担当Level>", File.ReadAllText(IniFile))
     End Sub
 End Class

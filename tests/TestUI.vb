@@ -45,10 +45,17 @@ Public Module TestUI
     Private Sub subAnswer(sender As Object, e As EventArgs)
         For Each frm As Form In Application.OpenForms
             If frm.Visible AndAlso frm.Modal AndAlso frm.Tag IsNot "answered" Then
+                ' A dialog that is shown again (the program keeps some) is answered again.
                 frm.Tag = "answered"
+                AddHandler frm.VisibleChanged, Sub() If Not frm.Visible Then frm.Tag = Nothing
                 Dim fld As FieldInfo = frm.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 If fld IsNot Nothing Then Messages.Add(CStr(fld.GetValue(frm)))
-                If Answers.Count > 0 Then Answers.Dequeue()(frm) Else frm.DialogResult = DialogResult.Cancel
+                Try
+                    If Answers.Count > 0 Then Answers.Dequeue()(frm) Else frm.DialogResult = DialogResult.Cancel
+                Catch ex As Exception
+                    Messages.Add(ex.Message)
+                    frm.DialogResult = DialogResult.Cancel
+                End Try
                 Exit For
             End If
         Next
@@ -88,6 +95,14 @@ Public Module TestUI
         Return dtb
     End Function
 
+    ''' <summary>The program's common settings file (F1 writes the staff back into it).</summary>
+    Public ReadOnly IniFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "INI", "共通設定.xml")
+
+    ''' <summary>Puts the settings file back as the source tree has it.</summary>
+    Public Sub ResetIni()
+        File.Copy(Path.Combine(RepoPath("src"), "INI", "共通設定.xml"), IniFile, True)
+    End Sub
+
     ''' <summary>Reloads the sample database.</summary>
     Public Sub ResetDB()
         Sql(File.ReadAllText(Path.Combine(RepoPath("db"), "schema.sql")) & File.ReadAllText(Path.Combine(RepoPath("db"), "data.sql")))
@@ -101,6 +116,7 @@ Public Module TestUI
     ''' <summary>Starts the program's form as the program shows it, after a fresh database.</summary>
     Public Function StartForm() As frmH0315MH
         ResetDB()
+        ResetIni()
         Messages.Clear()
         Answers.Clear()
         Dim frm As New frmH0315MH
@@ -112,5 +128,40 @@ Public Module TestUI
     ''' <summary>Presses a key on the form (function keys go through the key bar as the program's KeyDown does).</summary>
     Public Sub PressKey(ByVal ctl As Control, ByVal key As Keys)
         Invoke(ctl, "OnKeyDown", New KeyEventArgs(key))
+    End Sub
+End Module
+
+Public Module TestForm
+    ''' <summary>Types strText into a box and leaves it for ctlNext, as a user does.</summary>
+    Public Sub Enter(ByVal txt As Control, ByVal strText As String, ByVal ctlNext As Control)
+        txt.Focus()
+        txt.Text = strText
+        ctlNext.Focus()
+        Pump(100)
+    End Sub
+
+    ''' <summary>A dialog answer: pick the row of code lngCD in the master search dialog and press OK.</summary>
+    Public Function PickMaster(ByVal lngCD As Long) As Action(Of Form)
+        Return Sub(frm)
+                   Dim dgv = frm.Controls.OfType(Of DataGridView)().First()
+                   dgv.CurrentCell = dgv.Rows.Cast(Of DataGridViewRow)().First(Function(r) CLng(r.Cells(0).Value) = lngCD).Cells(0)
+                   frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>A dialog answer: type strText into the dialog's text box and press OK.</summary>
+    Public Function TypeAndOK(ByVal strText As String) As Action(Of Form)
+        Return Sub(frm)
+                   frm.Controls.OfType(Of TextBox)().First().Text = strText
+                   frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>Clicks function-key button intI (1–12) of the key bar with the mouse.</summary>
+    Public Sub ClickFkey(ByVal frm As frmH0315MH, ByVal intI As Integer)
+        Dim btn = frm.CntFP.Controls.OfType(Of Button)().First(Function(b) CInt(b.Tag) = intI)
+        Invoke(btn, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
+        Invoke(btn, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
+        Pump(100)
     End Sub
 End Module
