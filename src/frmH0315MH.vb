@@ -1304,8 +1304,9 @@ Partial Public Class frmH0315MH
     End Sub
 
     Private Sub cboMaker_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboMaker.SelectionChangeCommitted
-        Me.txtMaker.Text = gdtbMAKER.Rows(cboMaker.SelectedIndex)("CD").ToString
-        Me.lblMakerNM.Text = gdtbMAKER.Rows(cboMaker.SelectedIndex)("NM").ToString
+        Dim dtb As DataTable = If(gstrMakerSiire = "仕入先", gdtbSIIRE, gdtbMAKER)
+        Me.txtMaker.Text = dtb.Rows(cboMaker.SelectedIndex)("CD").ToString
+        Me.lblMakerNM.Text = dtb.Rows(cboMaker.SelectedIndex)("NM").ToString
         Me.cboMaker.Width = Me.cboMaker.Width - Me.lblMakerNM.Width
         Me.txtHinban.Focus()
     End Sub
