@@ -132,30 +132,54 @@ Module modCommon
     End Function
 
     ''' <summary>
-    ''' A calendar opening at the box's date (today when empty). A picked day is written as
+    ''' A month calendar opening at the box's date (today when empty). A picked day is written as
     ''' yyyy/MM/dd and gives True; Esc gives False and leaves the box as it was.
     ''' </summary>
     Public Function subShowCalendar(ByVal sender As Object, ByVal frmOwner As Form) As Boolean
         Dim txt As Control = CType(sender, Control)
-        Dim dtm As DateTime
-        If Not DateTime.TryParse(txt.Text, dtm) Then dtm = Today
-        Using frm As New Form, cal As New MonthCalendar
-            frm.FormBorderStyle = FormBorderStyle.FixedToolWindow
-            frm.StartPosition = FormStartPosition.CenterParent
-            frm.KeyPreview = True
-            frm.Text = "カレンダー"
-            cal.MaxSelectionCount = 1
-            cal.SetDate(dtm)
-            frm.ClientSize = cal.Size
-            frm.Controls.Add(cal)
-            AddHandler cal.DateSelected, Sub() frm.DialogResult = DialogResult.OK
-            AddHandler frm.KeyDown, Sub(s As Object, e As KeyEventArgs)
-                                        If e.KeyCode = Keys.Escape Then frm.DialogResult = DialogResult.Cancel
-                                        If e.KeyCode = Keys.Enter Then frm.DialogResult = DialogResult.OK
+        Dim dtmPick As DateTime
+        If Not DateTime.TryParse(txt.Text, dtmPick) Then dtmPick = Today
+        Dim dtmMonth As New DateTime(dtmPick.Year, dtmPick.Month, 1)
+        Using frm As New Form With {.Text = "カレンダー", .FormBorderStyle = FormBorderStyle.FixedToolWindow,
+                                    .StartPosition = FormStartPosition.CenterParent, .ClientSize = New Size(7 * 34 + 8, 7 * 28 + 12)}
+            Dim lblMonth As New Label With {.TextAlign = ContentAlignment.MiddleCenter, .Bounds = New Rectangle(40, 4, 7 * 34 - 72, 24)}
+            Dim btnPrev As New Button With {.Text = "<", .Bounds = New Rectangle(4, 4, 32, 24), .TabStop = False}
+            Dim btnNext As New Button With {.Text = ">", .Bounds = New Rectangle(7 * 34 - 28, 4, 32, 24), .TabStop = False}
+            Dim btnCancel As New Button With {.DialogResult = DialogResult.Cancel, .Bounds = New Rectangle(0, 0, 0, 0)}
+            Dim btnDay(41) As Button
+            Dim subDraw As Action = Sub()
+                                        lblMonth.Text = Format(dtmMonth, "yyyy年 M月")
+                                        Dim dtmFirst As DateTime = dtmMonth.AddDays(-dtmMonth.DayOfWeek)
+                                        For intI As Integer = 0 To 41
+                                            Dim dtmDay As DateTime = dtmFirst.AddDays(intI)
+                                            btnDay(intI).Text = dtmDay.Day.ToString()
+                                            btnDay(intI).Tag = dtmDay
+                                            btnDay(intI).ForeColor = If(dtmDay.Month <> dtmMonth.Month, Color.Gray, If(intI Mod 7 = 0, Color.Red, Color.Black))
+                                            If dtmDay = dtmPick Then frm.ActiveControl = btnDay(intI)
+                                        Next
                                     End Sub
+            For intI As Integer = 0 To 41
+                btnDay(intI) = New Button With {.Bounds = New Rectangle(4 + (intI Mod 7) * 34, 32 + (intI \ 7) * 28, 32, 26)}
+                AddHandler btnDay(intI).Click, Sub(s As Object, e As EventArgs)
+                                                   dtmPick = CDate(CType(s, Button).Tag)
+                                                   frm.DialogResult = DialogResult.OK
+                                               End Sub
+            Next
+            AddHandler btnPrev.Click, Sub()
+                                          dtmMonth = dtmMonth.AddMonths(-1)
+                                          subDraw()
+                                      End Sub
+            AddHandler btnNext.Click, Sub()
+                                          dtmMonth = dtmMonth.AddMonths(1)
+                                          subDraw()
+                                      End Sub
+            frm.Controls.AddRange({lblMonth, btnPrev, btnNext, btnCancel})
+            frm.Controls.AddRange(btnDay)
+            frm.CancelButton = btnCancel
+            subDraw()
             If frm.ShowDialog(frmOwner) <> DialogResult.OK Then Return False
-            txt.Text = Format(cal.SelectionStart, "yyyy/MM/dd")
         End Using
+        txt.Text = Format(dtmPick, "yyyy/MM/dd")
         Return True
     End Function
 

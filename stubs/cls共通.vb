@@ -11,7 +11,7 @@ Namespace cls共通
         Public Sub New()
             Text = "パスワード"
             FormBorderStyle = FormBorderStyle.FixedDialog
-            StartPosition = FormStartPosition.CenterParent
+            StartPosition = FormStartPosition.CenterScreen
             ClientSize = New Size(260, 80)
             mtxtPass.SetBounds(12, 12, 236, 24)
             Dim btnOK As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}

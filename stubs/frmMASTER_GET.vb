@@ -33,7 +33,7 @@ Namespace frmMASTER_GET
 
         Public Sub New()
             Text = "マスター検索"
-            StartPosition = FormStartPosition.CenterParent
+            StartPosition = FormStartPosition.CenterScreen
             FormBorderStyle = FormBorderStyle.FixedDialog
             KeyPreview = True
             ClientSize = New Size(420, 440)
