@@ -39,11 +39,8 @@ Public Class HeaderTests
                                                      ByVal strLabel As String, ByVal strSecond As String)
         OnUI(Sub()
                  ResetDB()
-                 ResetIni()
                  Sql("update SNAME set VALUE1 = " & intSetting & " where MAIN = 999 and SUB = 330")
-                 Dim frm As New frmH0315MH
-                 frm.Show()
-                 Pump(800)
+                 Dim frm = StartForm(False)
                  Try
                      Assert.Equal(strLabel, frm.lblMakerCD.Text)
                      Enter(frm.txtMaker, strCD, frm.txtHinban)

@@ -114,8 +114,8 @@ Public Module TestUI
     End Function
 
     ''' <summary>Starts the program's form as the program shows it, after a fresh database.</summary>
-    Public Function StartForm() As frmH0315MH
-        ResetDB()
+    Public Function StartForm(Optional ByVal blnFreshDB As Boolean = True) As frmH0315MH
+        If blnFreshDB Then ResetDB()
         ResetIni()
         Messages.Clear()
         Answers.Clear()
@@ -162,6 +162,50 @@ Public Module TestForm
         Dim btn = frm.CntFP.Controls.OfType(Of Button)().First(Function(b) CInt(b.Tag) = intI)
         Invoke(btn, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
         Invoke(btn, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 2, 2, 0))
+        Pump(100)
+    End Sub
+End Module
+
+Public Module TestGrid
+    ''' <summary>The DataGridView inside the grid stand-in.</summary>
+    Public Function Inner(ByVal frm As frmH0315MH) As DataGridView
+        Return frm.mrsMeisai.Controls.OfType(Of DataGridView)().First()
+    End Function
+
+    ''' <summary>Fills the key fields and presses Enter in 品番, as a user loads an item.</summary>
+    Public Sub LoadItem(ByVal frm As frmH0315MH, ByVal strHinban As String, Optional ByVal str掛率 As String = "0",
+                        Optional ByVal strMaker As String = "10")
+        Enter(frm.txtSDate, "20261215", frm.txtTanto)
+        Enter(frm.txt掛率, str掛率, frm.txtMaker)
+        Enter(frm.txtMaker, strMaker, frm.txtHinban)
+        frm.txtHinban.Text = strHinban
+        PressKey(frm.txtHinban, Keys.Enter)
+        Pump(100)
+    End Sub
+
+    ''' <summary>A column of the grid, row by row.</summary>
+    Public Function Column(ByVal frm As frmH0315MH, ByVal strCell As String) As Object()
+        Return Enumerable.Range(0, frm.mrsMeisai.RowCount).Select(Function(i) frm.mrsMeisai(i, strCell).Value).ToArray()
+    End Function
+
+    ''' <summary>Starts an edit of a cell with the first key typed.</summary>
+    Public Function BeginEdit(ByVal frm As frmH0315MH, ByVal intRow As Integer, ByVal strCell As String) As Control
+        frm.mrsMeisai.Focus()
+        frm.mrsMeisai.CurrentCellPosition = New GrapeCity.Win.MultiRow.CellPosition(intRow, strCell)
+        Inner(frm).BeginEdit(True)
+        Return frm.mrsMeisai.EditingControl
+    End Function
+
+    ''' <summary>Types strValue into a cell and presses Enter.</summary>
+    Public Sub EditCell(ByVal frm As frmH0315MH, ByVal intRow As Integer, ByVal strCell As String, ByVal strValue As String)
+        BeginEdit(frm, intRow, strCell).Text = strValue
+        GrapeCity.Win.MultiRow.SelectionActions.MoveToNextCell.Execute(frm.mrsMeisai)
+        Pump(100)
+    End Sub
+
+    ''' <summary>Clicks the content of a cell (the 取消 tick box).</summary>
+    Public Sub ClickCell(ByVal frm As frmH0315MH, ByVal intRow As Integer, ByVal strCell As String)
+        Invoke(Inner(frm), "OnCellContentClick", New DataGridViewCellEventArgs(Inner(frm).Columns(strCell).Index, intRow))
         Pump(100)
     End Sub
 End Module
