@@ -84,6 +84,8 @@ Namespace GrapeCity.Win.MultiRow
             End Get
             Set(value As Object)
                 mdgvCell.Value = value
+                ' The editor of the cell being edited shows the new value.
+                If mdgvCell.IsInEditMode Then mdgvCell.DataGridView.RefreshEdit()
             End Set
         End Property
 
@@ -335,7 +337,8 @@ Namespace GrapeCity.Win.MultiRow
                 .AllowUserToResizeRows = False
                 .SelectionMode = DataGridViewSelectionMode.CellSelect
                 .MultiSelect = False
-                .EditMode = DataGridViewEditMode.EditOnKeystrokeOrF2
+                ' The editing control stands at the current cell, so Home and double-click reach it.
+                .EditMode = DataGridViewEditMode.EditOnEnter
                 .ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
             End With
             Controls.Add(mdgv)
