@@ -3,9 +3,7 @@ Imports GrapeCity.Win.MultiRow
 Public Class GridTests
     <Fact>
     Public Sub Load_LinesInStoreOrderWithStockAndRateCosts()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      LoadItem(frm, "A100", "60")
                      Assert.Equal({1, 1, 1, 2, 2}, Column(frm, "TENPO").Select(Function(v) CInt(v)))
                      Assert.Equal({4900000000011L, 4900000000028L, 4900000000035L, 4900000000011L, 4900000000035L}, Column(frm, "JAN").Select(Function(v) CLng(v)))
@@ -16,19 +14,12 @@ Public Class GridTests
                      Assert.True(frm.CntFP.mcntFPintF_FUNC(5) AndAlso frm.CntFP.mcntFPintF_FUNC(12))
                      Assert.Equal({0, "KOSU"}, {frm.mrsMeisai.CurrentCellPosition.RowIndex, frm.mrsMeisai.CurrentCellPosition.CellName})
                      Assert.Empty(Messages)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub Load_RefusesDuplicatesUnknownItemAndFullGrid()
-        OnUI(Sub()
-                 ResetDB()
-                 Sql("update SYSTM set SIDENGYO = 6; update SNAME set VALUE1 = 1 where MAIN = 999 and SUB = 34")
-                 Dim frm = StartForm(False)
-                 Try
+        WithForm(Sub(frm)
                      Assert.Equal(2, CType(frm.mrsMeisai.Template, Template_F0314F).KOSU.DecimalPlaces)
                      LoadItem(frm, "A100")
                      LoadItem(frm, "A100")
@@ -39,19 +30,12 @@ Public Class GridTests
                                    "該当の メーカーと品番のデータは在りません",
                                    "登録は最大 6行までです。  追加出来ません。"}, Messages)
                      Assert.Equal(6, frm.mrsMeisai.RowCount)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub, "update SYSTM set SIDENGYO = 6; update SNAME set VALUE1 = 1 where MAIN = 999 and SUB = 34")
     End Sub
 
     <Fact>
     Public Sub Edit_RefusesBadValuesAndRecomputesLines()
-        OnUI(Sub()
-                 ResetDB()
-                 Sql("update SNAME set VALUE1 = 1 where MAIN = 999 and SUB = 279")
-                 Dim frm = StartForm(False)
-                 Try
+        WithForm(Sub(frm)
                      LoadItem(frm, "A100", "60")
                      EditCell(frm, 0, "KOSU", "10000")
                      Assert.Equal("KOSU", frm.mrsMeisai.CurrentCell.Name)
@@ -76,46 +60,31 @@ Public Class GridTests
                          Invoke(ctl, "OnKeyPress", k)
                      Next
                      Assert.Equal({True, True, False}, keys.Select(Function(k) k.Handled))
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub, "update SNAME set VALUE1 = 1 where MAIN = 999 and SUB = 279")
     End Sub
 
     <Theory>
     <InlineData(0, 1188.0)>
     <InlineData(1, 831.6)>
     Public Sub F5_MarksDownPricesAndCosts(ByVal int279 As Integer, ByVal dblCost As Double)
-        OnUI(Sub()
-                 ResetDB()
-                 Sql("update SNAME set VALUE1 = " & int279 & " where MAIN = 999 and SUB = 279")
-                 Dim frm = StartForm(False)
-                 Try
+        WithForm(Sub(frm)
                      LoadItem(frm, "A100")
                      Enter(frm.txt値引率, "30", frm.txt掛率)
                      Enter(frm.txt掛率, "60", frm.txtMaker)
                      PressKey(frm, Keys.F5)
                      Assert.Equal({1386D, CDec(dblCost)}, {CDec(frm.mrsMeisai(0, "UKIN_NEW").Value), CDec(frm.mrsMeisai(0, "DKIN_NEW").Value)})
                      Assert.Equal(1782D, CDec(frm.mrsMeisai(0, "NEBIKI_U").Value))
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub, "update SNAME set VALUE1 = " & int279 & " where MAIN = 999 and SUB = 279")
     End Sub
 
     <Fact>
     Public Sub Common_RoundTaxAndByteTrim()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      Assert.Equal({1.23D, 1.24D, -1.24D, 1.24D, -1.24D},
                                   {fncRound(1.239D, 2, 0), fncRound(1.235D, 2, 1), fncRound(-1.235D, 2, 1), fncRound(1.231D, 2, 2), fncRound(-1.231D, 2, 2)})
                      ' Department 11 is tax class 1: 8% until 2019/09/30, 10% from 2019/10/01.
                      Assert.Equal({1080D, 1100D}, {fncGet税込額(1000D, 0, 11, 20190930), fncGet税込額(1000D, 0, 11, 20191001)})
                      Assert.Equal({"あい", "a"}, {fncTrimByteSize("あいう", 5), fncTrimByteSize("aあ", 2)})
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 End Class

@@ -1,9 +1,7 @@
 Public Class HeaderTests
     <Fact>
     Public Sub Date_FormattedThenLockedDateRefused()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      Enter(frm.txtSDate, "20261215", frm.txtTanto)
                      Assert.Equal("2026/12/15", frm.txtSDate.Text)
                      Assert.Empty(Messages)
@@ -11,25 +9,17 @@ Public Class HeaderTests
                      Enter(frm.txtSDate, "20261130", frm.txtTanto)
                      Assert.Equal({"仕入ロック日 2026/12/01～2026/12/31以外は入力出来ません"}, Messages)
                      Assert.Same(frm.txtSDate, frm.ActiveControl)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub Staff_CodeShowsNameOrUnregistered()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      Enter(frm.txtTanto, "2", frm.txtBiko)
                      Assert.Equal("佐藤 花子", frm.lblTantoNM.Text)
                      Enter(frm.txtTanto, "9", frm.txtBiko)
                      Assert.Equal("未登録", frm.lblTantoNM.Text)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Theory>
@@ -37,11 +27,7 @@ Public Class HeaderTests
     <InlineData(1, "200", "大阪物産", "仕入先*：", "200 大阪物産")>
     Public Sub MakerOrSupplier_TakesCodeAndComboPick(ByVal intSetting As Integer, ByVal strCD As String, ByVal strNM As String,
                                                      ByVal strLabel As String, ByVal strSecond As String)
-        OnUI(Sub()
-                 ResetDB()
-                 Sql("update SNAME set VALUE1 = " & intSetting & " where MAIN = 999 and SUB = 330")
-                 Dim frm = StartForm(False)
-                 Try
+        WithForm(Sub(frm)
                      Assert.Equal(strLabel, frm.lblMakerCD.Text)
                      Enter(frm.txtMaker, strCD, frm.txtHinban)
                      Assert.Equal(strNM, frm.lblMakerNM.Text)
@@ -49,17 +35,12 @@ Public Class HeaderTests
                      frm.cboMaker.SelectedIndex = 1
                      Invoke(frm.cboMaker, "OnSelectionChangeCommitted", EventArgs.Empty)
                      Assert.Equal(strSecond, frm.txtMaker.Text & " " & frm.lblMakerNM.Text)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub, "update SNAME set VALUE1 = " & intSetting & " where MAIN = 999 and SUB = 330")
     End Sub
 
     <Fact>
     Public Sub ShiftF1_ChangesStaffOnlyWithThePassword()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      PressKey(frm, Keys.ShiftKey)
                      Answers.Enqueue(PickMaster(2))
                      Answers.Enqueue(TypeAndOK("1"))
@@ -73,17 +54,12 @@ Public Class HeaderTests
                      ClickFkey(frm, 1)
                      Assert.Equal({"00002", "佐藤 花子"}, {frm.CntHP.mcntHP_NAME(8), frm.CntHP.mcntHP_NAME(9)})
                      Assert.Equal({2L, 9}, {glngIni担当者, CLng(gintIni担当Level)})
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub NnsTextBox_CheckRules()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      ' 掛率: 0–100, 2 decimals, no minus, shown as #0.00; empty takes the default "0".
                      Assert.Equal({"12.50", Nothing, Nothing, Nothing}, {"12.5", "100.01", "1.234", "-1"}.Select(Function(s) frm.txt掛率.fncCheck(s)))
                      Enter(frm.txt掛率, "", frm.txtMaker)
@@ -96,9 +72,6 @@ Public Class HeaderTests
                      Enter(frm.txt値引率, "101", frm.txtMaker)
                      Assert.True(frm.txt値引率.NnsErrValue)
                      Assert.Same(frm.txt値引率, frm.ActiveControl)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 End Class

@@ -16,9 +16,7 @@ Public Class RegisterTests
 
     <Fact>
     Public Sub F12_RegistersOneSlipPerStoreAndSupplier()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      Register(frm, 4, Reply(DialogResult.No))
                      Dim rows = Sql(C_Lines).Rows.Cast(Of DataRow)().Select(Function(r) String.Join(",", r.ItemArray)).ToArray()
                      Assert.Equal({"1,1001,1,100,4900000000011,見切り,20261215,0,1,1,H0315MH",
@@ -26,27 +24,19 @@ Public Class RegisterTests
                                    "1,1002,1,200,4900000000035,見切り,20261215,0,1,1,H0315MH",
                                    "2,1003,1,100,4900000000011,見切り,20261215,0,1,1,H0315MH"}, rows)
                      Assert.Equal(0, frm.mrsMeisai.RowCount)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub F12_FailedInsertLeavesNoRowOfTheRun()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      ' The second slip's number is taken already.
                      Sql("insert into KAKUDOUP (KAISYA, S_DATE, TENPO, DENP, GRUP, KUBN, GYO) values (1, 20261215, 1, 1002, 0, 1, 1)")
                      Register(frm, -1, Reply(DialogResult.No))
                      Assert.Equal({"データの登録に失敗しました。"}, Messages.Skip(1))
                      Assert.Equal(1, Sql(C_Lines).Rows.Count)
                      Assert.Equal(5, frm.mrsMeisai.RowCount)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>

@@ -3,9 +3,7 @@ Imports System.IO
 Public Class StartTests
     <Fact>
     Public Sub Start_ShowsStaffKeysAndMasters()
-        OnUI(Sub()
-                 Dim frm = StartForm()
-                 Try
+        WithForm(Sub(frm)
                      Assert.Equal({"1", "山田 太郎"}, {frm.CntHP.mcntHP_NAME(8), frm.CntHP.mcntHP_NAME(9)})
                      Assert.True(frm.CntFP.mcntFPintF_FUNC(1) AndAlso frm.CntFP.mcntFPintF_FUNC(3))
                      Assert.False(frm.CntFP.mcntFPintF_FUNC(5) OrElse frm.CntFP.mcntFPintF_FUNC(12))
@@ -13,10 +11,7 @@ Public Class StartTests
                      Assert.Equal(50, gintMAX仕入伝票行)
                      Assert.Same(frm.txtSDate, frm.ActiveControl)
                      Assert.Empty(Messages)
-                 Finally
-                     frm.Close()
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>

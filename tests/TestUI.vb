@@ -125,6 +125,20 @@ Public Module TestUI
         Return frm
     End Function
 
+    ''' <summary>Runs act on the program's form, started after a fresh database (then strSQL), and closes it.</summary>
+    Public Sub WithForm(ByVal act As Action(Of frmH0315MH), Optional ByVal strSQL As String = Nothing)
+        OnUI(Sub()
+                 ResetDB()
+                 If strSQL IsNot Nothing Then Sql(strSQL)
+                 Dim frm = StartForm(False)
+                 Try
+                     act(frm)
+                 Finally
+                     frm.Close()
+                 End Try
+             End Sub)
+    End Sub
+
     ''' <summary>Presses a key on the form (function keys go through the key bar as the program's KeyDown does).</summary>
     Public Sub PressKey(ByVal ctl As Control, ByVal key As Keys)
         Invoke(ctl, "OnKeyDown", New KeyEventArgs(key))
