@@ -95,7 +95,6 @@ Namespace GrapeCity.ActiveReports
         ''' at each new key, one detail per row.</summary>
         Public Sub Run()
             Dim dtb As DataTable = TryCast(DataSource, DataTable)
-            If dtb Is Nothing AndAlso TypeOf DataSource Is DataView Then dtb = DirectCast(DataSource, DataView).ToTable()
             Dim lstPages As New List(Of Bitmap)
             Dim strKey As String = Nothing
             Dim drwGroup As DataRow = Nothing

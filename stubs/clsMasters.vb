@@ -155,7 +155,6 @@ Namespace clsSNAME
             Public mintKAISYA As Integer
             Public mintMAIN As Integer
             Public mlngSUB As Long
-            Public mstrNM As String
             Public mdecVALUE1 As Decimal
             Public mdecVALUE2 As Decimal
         End Structure
@@ -164,10 +163,9 @@ Namespace clsSNAME
         ''' <summary>Reads the name row keyed by mudtSNAME(0); False when absent.</summary>
         Public Function fncその他名_get() As Boolean
             With mudtSNAME(0)
-                Dim drw As DataRow = fncRow("select NM, VALUE1, VALUE2 from SNAME where KAISYA = @p0 and MAIN = @p1 and SUB = @p2",
+                Dim drw As DataRow = fncRow("select VALUE1, VALUE2 from SNAME where KAISYA = @p0 and MAIN = @p1 and SUB = @p2",
                                             .mintKAISYA, .mintMAIN, .mlngSUB)
                 If drw Is Nothing Then Return False
-                .mstrNM = drw("NM").ToString()
                 .mdecVALUE1 = CDec(drw("VALUE1"))
                 .mdecVALUE2 = CDec(drw("VALUE2"))
             End With

@@ -48,6 +48,7 @@ Public Class GridTests
                      EditCell(frm, 0, "TAG", "2")
                      Assert.Equal({"数量が大き過ぎます。  10000", "このラベルコードは登録にありません。"}, Messages)
                      Assert.Equal("MAISU", frm.mrsMeisai.CurrentCell.Name)
+                     Assert.Equal("タグの印刷枚数を確認、入力して下さい。", frm.CntFP.mcntFPstrMsg)
                      ' 取消 leaves the line out of the totals; a second click brings it back.
                      ClickCell(frm, 0, "chkDelete")
                      Assert.Equal("12", frm.lblTkosu.Text)

@@ -17,8 +17,21 @@ Public Class HeaderTests
         WithForm(Sub(frm)
                      Enter(frm.txtTanto, "2", frm.txtBiko)
                      Assert.Equal("佐藤 花子", frm.lblTantoNM.Text)
+                     Assert.Equal("備考を入力して下さい。", frm.CntFP.mcntFPstrMsg)
                      Enter(frm.txtTanto, "9", frm.txtBiko)
                      Assert.Equal("未登録", frm.lblTantoNM.Text)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Calendar_HomeWritesThePickedDay()
+        WithForm(Sub(frm)
+                     frm.txtSDate.Focus()
+                     Answers.Enqueue(Sub(dlg) dlg.Controls.OfType(Of Button)().First(Function(b) Equals(b.Tag, #12/20/2026#)).PerformClick())
+                     PressKey(frm.txtSDate, Keys.Home)
+                     Pump(100)
+                     Assert.Equal("2026/12/20", frm.txtSDate.Text)
+                     Assert.Same(frm.txtTanto, frm.ActiveControl)
                  End Sub)
     End Sub
 

@@ -15,6 +15,16 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub F3_ClearsKeysAndGrid()
+        WithForm(Sub(frm)
+                     LoadItem(frm, "A100")
+                     PressKey(frm, Keys.F3)
+                     Assert.Equal({"", "", "0"}, {frm.txtMaker.Text, frm.txtHinban.Text, frm.lblTkosu.Text})
+                     Assert.Equal(0, frm.mrsMeisai.RowCount)
+                 End Sub)
+    End Sub
+
+    <Fact>
     Public Sub F1_ClosesAndWritesStaffBack()
         OnUI(Sub()
                  Dim frm = StartForm()
