@@ -20,6 +20,11 @@ Public Class HeaderTests
                      Assert.Equal("備考を入力して下さい。", frm.CntFP.mcntFPstrMsg)
                      Enter(frm.txtTanto, "9", frm.txtBiko)
                      Assert.Equal("未登録", frm.lblTantoNM.Text)
+                     ' A pick from the combo leaves it as wide as it was.
+                     Dim intWidth As Integer = frm.cboTanto.Width
+                     PickCombo(frm.cboTanto, 0)
+                     Assert.Equal({"1", "山田 太郎"}, {frm.txtTanto.Text, frm.lblTantoNM.Text})
+                     Assert.Equal(intWidth, frm.cboTanto.Width)
                  End Sub)
     End Sub
 
@@ -45,9 +50,10 @@ Public Class HeaderTests
                      Enter(frm.txtMaker, strCD, frm.txtHinban)
                      Assert.Equal(strNM, frm.lblMakerNM.Text)
                      ' The combo's second row, from the table that filled it.
-                     frm.cboMaker.SelectedIndex = 1
-                     Invoke(frm.cboMaker, "OnSelectionChangeCommitted", EventArgs.Empty)
+                     Dim intWidth As Integer = frm.cboMaker.Width
+                     PickCombo(frm.cboMaker, 1)
                      Assert.Equal(strSecond, frm.txtMaker.Text & " " & frm.lblMakerNM.Text)
+                     Assert.Equal(intWidth, frm.cboMaker.Width)
                  End Sub, "update SNAME set VALUE1 = " & intSetting & " where MAIN = 999 and SUB = 330")
     End Sub
 

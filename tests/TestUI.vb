@@ -171,6 +171,14 @@ Public Module TestForm
                End Sub
     End Function
 
+    ''' <summary>Picks row intIndex from a combo's drop-down list (opened, committed, closed).</summary>
+    Public Sub PickCombo(ByVal cbo As ComboBox, ByVal intIndex As Integer)
+        Invoke(cbo, "OnDropDown", EventArgs.Empty)
+        cbo.SelectedIndex = intIndex
+        Invoke(cbo, "OnSelectionChangeCommitted", EventArgs.Empty)
+        Invoke(cbo, "OnDropDownClosed", EventArgs.Empty)
+    End Sub
+
     ''' <summary>Clicks function-key button intI (1–12) of the key bar with the mouse.</summary>
     Public Sub ClickFkey(ByVal frm As frmH0315MH, ByVal intI As Integer)
         Dim btn = frm.CntFP.Controls.OfType(Of Button)().First(Function(b) CInt(b.Tag) = intI)
