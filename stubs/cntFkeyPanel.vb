@@ -98,8 +98,9 @@ Namespace cntFkeyPanel
             If e.Button <> MouseButtons.Left Then Exit Sub
             Dim btn As Control = CType(sender, Control)
             Dim intF As Integer = CInt(btn.Tag) + mintShift
-            RaiseEvent cntFkey_Mouse(False, intF)
+            ' The key's job runs while the button still counts as pressed; the release comes after.
             If btn.ClientRectangle.Contains(e.Location) AndAlso mcntFPintF_FUNC(intF) Then RaiseEvent cntFkey_Down(intF)
+            RaiseEvent cntFkey_Mouse(False, intF)
         End Sub
     End Class
 End Namespace

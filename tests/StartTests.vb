@@ -35,4 +35,16 @@ Public Class StartTests
         ' Staff 1's level in TANTO is 1; the file started with 0.
         Assert.Contains("<Xml担当Level>1</Xml担当Level>", File.ReadAllText(IniFile))
     End Sub
+
+    <Fact>
+    Public Sub F1_ClickedClosesPastARefusedValue()
+        OnUI(Sub()
+                 Dim frm = StartForm()
+                 frm.txt値引率.Focus()
+                 frm.txt値引率.Text = "150"
+                 ClickFkey(frm, 1)
+                 Assert.True(frm.IsDisposed)
+                 Assert.Empty(Messages)
+             End Sub)
+    End Sub
 End Class
