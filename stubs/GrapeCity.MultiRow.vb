@@ -344,6 +344,14 @@ Namespace GrapeCity.Win.MultiRow
             Controls.Add(mdgv)
         End Sub
 
+        ''' <summary>Focused while the focus is anywhere inside (the editor, the grid), so that taking the
+        ''' focus again (Focus(), the form coming back from a dialog) does not leave the cell.</summary>
+        Public Overrides ReadOnly Property Focused As Boolean
+            Get
+                Return ContainsFocus
+            End Get
+        End Property
+
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
@@ -563,6 +571,9 @@ Namespace GrapeCity.Win.MultiRow
                     objAction.Execute(mgrid)
                     Return True
                 End If
+                ' Mono hands the editor's keys to the grid too: a key the editor wants (Home…) is its alone.
+                Dim ctl As IDataGridViewEditingControl = TryCast(EditingControl, IDataGridViewEditingControl)
+                If ctl IsNot Nothing AndAlso ctl.EditingControlWantsInputKey(e.KeyData, True) Then Return False
                 Return MyBase.ProcessDataGridViewKey(e)
             End Function
 

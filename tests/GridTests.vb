@@ -38,6 +38,10 @@ Public Class GridTests
         WithForm(Sub(frm)
                      LoadItem(frm, "A100", "60")
                      EditCell(frm, 0, "KOSU", "10000")
+                     ' The form is activated again after the message, as a window manager does (WM_ACTIVATE):
+                     ' no second message, the cell stays.
+                     Invoke(frm, "WndProc", Message.Create(frm.Handle, &H6, New IntPtr(1), IntPtr.Zero))
+                     Pump()
                      Assert.Equal("KOSU", frm.mrsMeisai.CurrentCell.Name)
                      EditCell(frm, 0, "KOSU", "6")
                      Assert.Equal("18", frm.lblTkosu.Text)
@@ -49,6 +53,15 @@ Public Class GridTests
                      Assert.Equal({"数量が大き過ぎます。  10000", "このラベルコードは登録にありません。"}, Messages)
                      Assert.Equal("MAISU", frm.mrsMeisai.CurrentCell.Name)
                      Assert.Equal("タグの印刷枚数を確認、入力して下さい。", frm.CntFP.mcntFPstrMsg)
+                     ' Home in タグ lists the labels; a pick moves on to 枚数, where the next digit goes.
+                     Answers.Enqueue(Sub(dlg)
+                                         Dim lst = dlg.Controls.OfType(Of ListBox)().First()
+                                         lst.SelectedItem = lst.Items.Cast(Of String)().First(Function(s) Val(Trim(s)) = 5)
+                                         dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                     End Sub)
+                     KeyInCell(frm, 1, "TAG", System.Windows.Forms.Keys.Home)
+                     EditCell(frm, 1, frm.mrsMeisai.CurrentCell.Name, "7")
+                     Assert.Equal({5D, 7D, 5D}, {"TAG", "MAISU", "KOSU"}.Select(Function(c) CDec(frm.mrsMeisai(1, c).Value)))
                      ' 取消 leaves the line out of the totals; a second click brings it back.
                      ClickCell(frm, 0, "chkDelete")
                      Assert.Equal("12", frm.lblTkosu.Text)

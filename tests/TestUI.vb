@@ -225,6 +225,14 @@ Public Module TestGrid
         Pump(100)
     End Sub
 
+    ''' <summary>Presses a key in a cell: the grid's window gets the key message (WM_KEYDOWN), as from the keyboard.</summary>
+    Public Sub KeyInCell(ByVal frm As frmH0315MH, ByVal intRow As Integer, ByVal strCell As String, ByVal key As Keys)
+        frm.mrsMeisai.Focus()
+        frm.mrsMeisai.CurrentCellPosition = New GrapeCity.Win.MultiRow.CellPosition(intRow, strCell)
+        Invoke(Inner(frm), "WndProc", Message.Create(Inner(frm).Handle, &H100, New IntPtr(key), IntPtr.Zero))
+        Pump()
+    End Sub
+
     ''' <summary>Clicks the content of a cell (the 取消 tick box).</summary>
     Public Sub ClickCell(ByVal frm As frmH0315MH, ByVal intRow As Integer, ByVal strCell As String)
         Invoke(Inner(frm), "OnCellContentClick", New DataGridViewCellEventArgs(Inner(frm).Columns(strCell).Index, intRow))
