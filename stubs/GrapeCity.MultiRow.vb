@@ -229,6 +229,12 @@ Namespace GrapeCity.Win.MultiRow
             MyBase.OnKeyPress(e)
         End Sub
 
+        ''' <summary>Mono raises no DoubleClick from the box inside: the second click of a pair is one.</summary>
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            MyBase.OnMouseDown(e)
+            If e.Clicks = 2 Then OnDoubleClick(e)
+        End Sub
+
         Protected Overrides Sub OnTextChanged(e As EventArgs)
             MyBase.OnTextChanged(e)
             EditingControlValueChanged = True

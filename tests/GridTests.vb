@@ -54,14 +54,15 @@ Public Class GridTests
                      Assert.Equal("MAISU", frm.mrsMeisai.CurrentCell.Name)
                      Assert.Equal("タグの印刷枚数を確認、入力して下さい。", frm.CntFP.mcntFPstrMsg)
                      ' Home in タグ lists the labels; a pick moves on to 枚数, where the next digit goes.
-                     Answers.Enqueue(Sub(dlg)
-                                         Dim lst = dlg.Controls.OfType(Of ListBox)().First()
-                                         lst.SelectedItem = lst.Items.Cast(Of String)().First(Function(s) Val(Trim(s)) = 5)
-                                         dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
-                                     End Sub)
+                     Answers.Enqueue(PickLabel(5))
                      KeyInCell(frm, 1, "TAG", System.Windows.Forms.Keys.Home)
                      EditCell(frm, 1, frm.mrsMeisai.CurrentCell.Name, "7")
                      Assert.Equal({5D, 7D, 5D}, {"TAG", "MAISU", "KOSU"}.Select(Function(c) CDec(frm.mrsMeisai(1, c).Value)))
+                     ' A double-click in タグ lists them too.
+                     Answers.Enqueue(PickLabel(2))
+                     Invoke(BeginEdit(frm, 2, "TAG"), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 2, 3, 5, 0))
+                     Pump()
+                     Assert.Equal(2D, CDec(frm.mrsMeisai(2, "TAG").Value))
                      ' 取消 leaves the line out of the totals; a second click brings it back.
                      ClickCell(frm, 0, "chkDelete")
                      Assert.Equal("12", frm.lblTkosu.Text)

@@ -163,6 +163,15 @@ Public Module TestForm
                End Sub
     End Function
 
+    ''' <summary>A dialog answer: pick label layout intNo in the label list and press OK.</summary>
+    Public Function PickLabel(ByVal intNo As Integer) As Action(Of Form)
+        Return Sub(frm)
+                   Dim lst = frm.Controls.OfType(Of ListBox)().First()
+                   lst.SelectedItem = lst.Items.Cast(Of String)().First(Function(s) Val(Trim(s)) = intNo)
+                   frm.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
     ''' <summary>A dialog answer: type strText into the dialog's text box and press OK.</summary>
     Public Function TypeAndOK(ByVal strText As String) As Action(Of Form)
         Return Sub(frm)
