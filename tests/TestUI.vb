@@ -236,8 +236,7 @@ Public Module TestGrid
 
     ''' <summary>Presses a key in a cell: the grid's window gets the key message (WM_KEYDOWN), as from the keyboard.</summary>
     Public Sub KeyInCell(ByVal frm As frmH0315MH, ByVal intRow As Integer, ByVal strCell As String, ByVal key As Keys)
-        frm.mrsMeisai.Focus()
-        frm.mrsMeisai.CurrentCellPosition = New GrapeCity.Win.MultiRow.CellPosition(intRow, strCell)
+        BeginEdit(frm, intRow, strCell)
         Invoke(Inner(frm), "WndProc", Message.Create(Inner(frm).Handle, &H100, New IntPtr(key), IntPtr.Zero))
         Pump()
     End Sub
