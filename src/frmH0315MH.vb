@@ -1307,7 +1307,6 @@ Partial Public Class frmH0315MH
         Dim dtb As DataTable = If(gstrMakerSiire = "仕入先", gdtbSIIRE, gdtbMAKER)
         Me.txtMaker.Text = dtb.Rows(cboMaker.SelectedIndex)("CD").ToString
         Me.lblMakerNM.Text = dtb.Rows(cboMaker.SelectedIndex)("NM").ToString
-        Me.txtHinban.Focus()
     End Sub
 
     Private Sub cboTanto_DropDown(sender As Object, e As EventArgs) Handles cboTanto.DropDown
@@ -1322,7 +1321,6 @@ Partial Public Class frmH0315MH
     Private Sub cboTanto_SelectionChangeCommitted(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboTanto.SelectionChangeCommitted
         Me.txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex)("CD").ToString
         Me.lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex)("NM").ToString
-        Me.txtBiko.Focus()
     End Sub
 
     Private Sub txtSDate_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSDate.DoubleClick

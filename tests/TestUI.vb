@@ -180,12 +180,12 @@ Public Module TestForm
                End Sub
     End Function
 
-    ''' <summary>Picks row intIndex from a combo's drop-down list (opened, committed, closed).</summary>
+    ''' <summary>Picks row intIndex of a combo with the mouse, through Mono's own drop-down list: the combo is focused and opened, and the button is released on the row.</summary>
     Public Sub PickCombo(ByVal cbo As ComboBox, ByVal intIndex As Integer)
-        Invoke(cbo, "OnDropDown", EventArgs.Empty)
-        cbo.SelectedIndex = intIndex
-        Invoke(cbo, "OnSelectionChangeCommitted", EventArgs.Empty)
-        Invoke(cbo, "OnDropDownClosed", EventArgs.Empty)
+        cbo.Focus()
+        cbo.DroppedDown = True
+        Dim lst As Object = GetType(ComboBox).GetField("listbox_ctrl", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(cbo)
+        Invoke(lst, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, cbo.ItemHeight * intIndex + 2, 0))
     End Sub
 
     ''' <summary>Clicks function-key button intI (1–12) of the key bar with the mouse.</summary>
