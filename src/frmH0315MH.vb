@@ -2054,7 +2054,8 @@ Partial Public Class frmH0315MH
         If gobjKAKUDOUP.FncSQL_DataTable_EXEC(dtbJanList, strSQL) Then
             If dtbJanList.Rows.Count > 0 Then
 
-                ' Remembers the first newly added row so focus can be put on its quantity cell.
+                ' Remembers the first newly added row so focus can be put on its quantity cell,
+                ' when any row was added.
                 intIndex = Me.mrsMeisai.RowCount
                 '明細にセット
                 Call Disp_JanList(dtbJanList)
@@ -2067,7 +2068,7 @@ Partial Public Class frmH0315MH
                 mblnFkeyUse(C_Fkey_F12) = True
                 subFkey_Function()
                 Me.mrsMeisai.Focus()
-                Me.mrsMeisai.CurrentCellPosition = New CellPosition(intIndex, "KOSU")
+                If intIndex < Me.mrsMeisai.RowCount Then Me.mrsMeisai.CurrentCellPosition = New CellPosition(intIndex, "KOSU")
             Else
                 MessageBox.Show(strErrMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 subSetFocus_KeyControl()

@@ -449,8 +449,6 @@ Namespace GrapeCity.Win.MultiRow
                 Return New CellPosition(mdgv.CurrentCell.RowIndex, mdgv.Columns(mdgv.CurrentCell.ColumnIndex).Name)
             End Get
             Set(value As CellPosition)
-                ' A row that is not there (nothing was added) leaves the current cell as it is.
-                If value.RowIndex < 0 OrElse value.RowIndex >= mdgv.RowCount Then Exit Property
                 mdgv.CurrentCell = mdgv(value.CellName, value.RowIndex)
             End Set
         End Property
