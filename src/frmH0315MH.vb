@@ -499,14 +499,15 @@ Partial Public Class frmH0315MH
                             strMsg = "パスワードが違います。" & "担当者入力できません"
                             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             mblnERR_On = True
-                            Call fnc検索ByMasterGet(0)              '無Masterｱｸｾｽ 
+                            CntHP.mcntHP_NAME(8) = glngIni担当者.ToString()
+                            Call fnc検索ByMasterGet(-14)              'TANTO
                         End If
                     End If
                 End If
             Else
                 CntHP.mcntHP_NAME(9) = "担当者未登録"
                 mblnERR_On = True
-                Call fnc検索ByMasterGet(0)              '無Masterｱｸｾｽ
+                Call fnc検索ByMasterGet(-14)              'TANTO
             End If
         End If
         CntHP.mcntHP_Disp()

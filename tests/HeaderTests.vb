@@ -65,7 +65,7 @@ Public Class HeaderTests
                      Answers.Enqueue(TypeAndOK("1"))
                      ClickFkey(frm, 1)
                      Assert.Equal({"パスワードが違います。担当者入力できません"}, Messages)
-                     Assert.Equal(1L, glngIni担当者)
+                     Assert.Equal({"1", 1L}, {frm.CntHP.mcntHP_NAME(8), glngIni担当者})
 
                      PressKey(frm, Keys.ShiftKey)
                      Answers.Enqueue(PickMaster(2))

@@ -15,6 +15,16 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub Start_UnknownStaffIsPickedFromTheStaffList()
+        ' Staff 1 of the settings is not in the master: the staff list opens, and again after a wrong password.
+        WithForm(Sub(frm)
+                     Assert.Equal({"2", "佐藤 花子"}, {frm.CntHP.mcntHP_NAME(8), frm.CntHP.mcntHP_NAME(9)})
+                     Assert.Equal({"パスワードが違います。担当者入力できません"}, Messages)
+                 End Sub, "delete from TANTO where CD = 1",
+                 {PickMaster(2), TypeAndOK("1"), Reply(DialogResult.OK), PickMaster(2), TypeAndOK("1234")})
+    End Sub
+
+    <Fact>
     Public Sub F3_ClearsKeysAndGrid()
         WithForm(Sub(frm)
                      LoadItem(frm, "A100")

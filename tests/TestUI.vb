@@ -113,12 +113,13 @@ Public Module TestUI
         Return obj.GetType().GetMethod(strName, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).Invoke(obj, args)
     End Function
 
-    ''' <summary>Starts the program's form as the program shows it, after a fresh database.</summary>
-    Public Function StartForm(Optional ByVal blnFreshDB As Boolean = True) As frmH0315MH
+    ''' <summary>Starts the program's form as the program shows it, after a fresh database; startAnswers answer the dialogs of its start.</summary>
+    Public Function StartForm(Optional ByVal blnFreshDB As Boolean = True, Optional ByVal startAnswers() As Action(Of Form) = Nothing) As frmH0315MH
         If blnFreshDB Then ResetDB()
         ResetIni()
         Messages.Clear()
         Answers.Clear()
+        If startAnswers IsNot Nothing Then Array.ForEach(startAnswers, AddressOf Answers.Enqueue)
         Dim frm As New frmH0315MH
         frm.Show()
         Pump(800)
@@ -126,11 +127,11 @@ Public Module TestUI
     End Function
 
     ''' <summary>Runs act on the program's form, started after a fresh database (then strSQL), and closes it.</summary>
-    Public Sub WithForm(ByVal act As Action(Of frmH0315MH), Optional ByVal strSQL As String = Nothing)
+    Public Sub WithForm(ByVal act As Action(Of frmH0315MH), Optional ByVal strSQL As String = Nothing, Optional ByVal startAnswers() As Action(Of Form) = Nothing)
         OnUI(Sub()
                  ResetDB()
                  If strSQL IsNot Nothing Then Sql(strSQL)
-                 Dim frm = StartForm(False)
+                 Dim frm = StartForm(False, startAnswers)
                  Try
                      act(frm)
                  Finally
