@@ -1478,7 +1478,7 @@ Partial Public Class frmH0315MH
 
         strCompareItem = Me.mrsMeisai.CurrentCell.Name
         If strCompareItem = "KOSU" Then
-            If Not mblnChk_Cancel AndAlso decNewValue < -9999.99 Or 9999.99 < decNewValue Then
+            If Not mblnChk_Cancel AndAlso (decNewValue < -9999.99 Or 9999.99 < decNewValue) Then
 
                 strMsg = "数量が大き過ぎます。  " & decNewValue.ToString()
                 MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -2390,7 +2390,7 @@ Partial Public Class frmH0315MH
                         Dim strText As String = ctl.Text
                         ' 小数点を除く  
                         Dim i As Integer = strText.IndexOf("."c)
-                        If i >= 0 Then strText = strText.Substring(0, strText.Length - i)
+                        If i >= 0 Then strText = strText.Substring(0, i)
 
 
                         strText = strText.Replace(",", "")
