@@ -205,7 +205,6 @@ Partial Public Class frmH0315MH
             subMF_Index_Get_その他名(gdtbSIZE, intI)
         End If
 
-        ''11-28
         If mblnModeASP = False Then
             lblPrinter.Text = fncCheckPrinter(mXml画面定義.XmlMyPrinter.Trim())
         Else
@@ -484,7 +483,6 @@ Partial Public Class frmH0315MH
             blnFind = gobjTanto.fncTANTO_Check()
             If blnFind = True Then
                 If blnCheck = False Then
-                    '23-38
                     Call subTANTO_OK(lngTANTO)
                 Else
                     ' A staff member with password 0 is accepted without the dialog. Otherwise the
