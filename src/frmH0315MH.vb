@@ -148,7 +148,7 @@ Partial Public Class frmH0315MH
         Dim strRtn As String
         Dim ctrlCombo As ComboBox
         Dim intI As Integer
-        Dim udtteplate As Template_F0314F
+        Dim udtTemplate As Template_F0314F
 
         CntFP.mcntFPstrMsg = " 初期情報を取得中・・・  しばらくお待ち下さい"
         CntFP.cntsubFP_Disp(5)
@@ -227,10 +227,10 @@ Partial Public Class frmH0315MH
 
         ' 数量を少数2桁対応の時、Templateを設定
         If gbln数量小数桁 Then
-            udtteplate = New Template_F0314F
-            udtteplate.KOSU.DecimalPlaces = 2
-            udtteplate.ZKOSU.DecimalPlaces = 2
-            Me.mrsMeisai.Template = udtteplate
+            udtTemplate = New Template_F0314F
+            udtTemplate.KOSU.DecimalPlaces = 2
+            udtTemplate.ZKOSU.DecimalPlaces = 2
+            Me.mrsMeisai.Template = udtTemplate
         End If
 
         mblnChk_Cancel = False
@@ -1796,7 +1796,7 @@ Partial Public Class frmH0315MH
     ''' <remarks></remarks>
     Private Function Execute() As Integer
         Dim intMRow As Integer = 0
-        Dim intPrevTenpo As Integer = 0
+        Dim intSaveTenpo As Integer = 0
         Dim intSaveSiire As Integer = 0
         Dim intItemRow As Integer = 0
         Dim intMrowCnt As Integer = 0
@@ -1848,9 +1848,7 @@ Partial Public Class frmH0315MH
             ' mudtM is left unused. After each insert it is reset to 0, so every slip numbers its
             ' lines from 1.
             intMrowCnt += 1
-            ' Despite the name, this holds the store of the current row. It is compared with the
-            ' next row below to decide where the slip ends.
-            intPrevTenpo = CType(defView(intItemRow).Item("TENPO"), Integer)
+            intSaveTenpo = CType(defView(intItemRow).Item("TENPO"), Integer)
             intSaveSiire = CType(defView(intItemRow).Item("SIIRE"), Integer)
 
             With gobjKAKUDOUP.mudtM(intMrowCnt)
@@ -1919,7 +1917,7 @@ Partial Public Class frmH0315MH
             ' OrElse is required here. When intItemRow is the last index, the next-row lookups
             ' must not run, because defView(intItemRow + 1) would be past the end.
             If intItemRow = defView.Count - 1 _
-                OrElse intPrevTenpo <> CType(defView(intItemRow + 1).Item("TENPO"), Integer) _
+                OrElse intSaveTenpo <> CType(defView(intItemRow + 1).Item("TENPO"), Integer) _
                 OrElse intSaveSiire <> CType(defView(intItemRow + 1).Item("SIIRE"), Integer) _
                 Then
                 '
@@ -1931,7 +1929,7 @@ Partial Public Class frmH0315MH
                     ' mintM_Max tells the insert how many lines of mudtM (1 to intMrowCnt) belong
                     ' to this slip.
                     .mintM_Max = intMrowCnt
-                    .mudtKEY.mintTENPO = intPrevTenpo
+                    .mudtKEY.mintTENPO = intSaveTenpo
                     .mudtKEY.mintDENP = gobjCommDB.mintSirtzSEQ_999
                 End With
                 ' Insert DB
@@ -2151,7 +2149,7 @@ Partial Public Class frmH0315MH
         Dim intCnt As Integer
         Dim intCurRow As Integer
         Dim udtSYOHN As New clsSYOHN.mclsSYOHN.Data
-        Dim strNM As String
+        Dim strMsg As String
         intCnt = 0
         Dim drwOneRecord As DataRow
         '
@@ -2225,9 +2223,9 @@ Partial Public Class frmH0315MH
         Next intCurPos
 
         If intCnt > 0 Then
-            strNM = "既に表示済みの商品が " & intCnt & _
+            strMsg = "既に表示済みの商品が " & intCnt & _
                     "件ありました。" & vbCrLf & "    これらを除いて追加表示しました。"
-            MessageBox.Show(strNM, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
         End If
 
@@ -2405,7 +2403,7 @@ Partial Public Class frmH0315MH
         End Select
     End Sub
 
-    Private Sub ChageRowColor(intMRow As Integer, colBack As Color)
+    Private Sub ChangeRowColor(intMRow As Integer, colBack As Color)
         For Each objCell As Cell In mrsMeisai.Rows(intMRow).Cells
             ' Turns off the gradient so the alternating-row gradient does not hide the chosen
             ' background color.

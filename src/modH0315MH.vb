@@ -578,7 +578,7 @@ Module modH0315MH
 
         Dim intCntSheet As Integer = -1
 
-        Dim objReportREPORTX As rptSITZ
+        Dim objReport As rptSITZ
         Dim strMsg As String
 
         strMsg = ""
@@ -615,19 +615,19 @@ Module modH0315MH
         '**************************************************
         ' レポートのインスタンス生成
         '**************************************************
-        objReportREPORTX = New rptSITZ
+        objReport = New rptSITZ
         '**************************************************
         ' 取得したDataTableをDataSource
         '**************************************************
-        objReportREPORTX.DataSource = gdtbPrint
+        objReport.DataSource = gdtbPrint
 
         ' Orientation is set before Run so the pages are laid out in landscape.
-        objReportREPORTX.Document.Printer.Landscape = True
+        objReport.Document.Printer.Landscape = True
         '**************************************************
         ' レポートを表示
         '**************************************************
-        My.Forms.frmView.Viewer1.Document = objReportREPORTX.Document
-        objReportREPORTX.Run()
+        My.Forms.frmView.Viewer1.Document = objReport.Document
+        objReport.Run()
         CntFP.mcntFPintPbar(1) = 100
         CntFP.cntsubFP_Disp(6)
         If My.Forms.frmView.ShowDialog() = DialogResult.Yes Then
