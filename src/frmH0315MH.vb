@@ -146,8 +146,6 @@ Partial Public Class frmH0315MH
     '==============================================================================================
     Private Sub subInitDB()
         Dim strRtn As String
-        Dim ctrlCombo As ComboBox
-        Dim intI As Integer
         Dim udtTemplate As Template_F0314F
 
         CntFP.mcntFPstrMsg = " 初期情報を取得中・・・  しばらくお待ち下さい"
@@ -162,29 +160,19 @@ Partial Public Class frmH0315MH
         lblMakerCD.Text = gstrMakerSiire & "*："
 
         ' set cbo店舗
-        ctrlCombo = Nothing
-        subMF_Index_Get_Tenpo(ctrlCombo)
+        subMF_Index_Get_Tenpo(Nothing)
         ' set cbo担当者
-        ctrlCombo = Me.cboTanto
-        subMF_Index_Get_Tanto(ctrlCombo)
-        Me.cboTanto = ctrlCombo
+        subMF_Index_Get_Tanto(Me.cboTanto)
         ' set cbo部門
-        ctrlCombo = Nothing
-        subMF_Index_Get_Bumon(ctrlCombo)
+        subMF_Index_Get_Bumon(Nothing)
 
         ' set cboメーカー
         If gstrMakerSiire = "仕入先" Then
-            ctrlCombo = Nothing
-            subMF_Index_Get_Maker(ctrlCombo)
-            ctrlCombo = Me.cboMaker
-            subMF_Index_Get_Siire(ctrlCombo)
-            Me.cboMaker = ctrlCombo
+            subMF_Index_Get_Maker(Nothing)
+            subMF_Index_Get_Siire(Me.cboMaker)
         Else
-            ctrlCombo = Me.cboMaker
-            subMF_Index_Get_Maker(ctrlCombo)
-            Me.cboMaker = ctrlCombo
-            ctrlCombo = Nothing
-            subMF_Index_Get_Siire(ctrlCombo)
+            subMF_Index_Get_Maker(Me.cboMaker)
+            subMF_Index_Get_Siire(Nothing)
         End If
         ' The designer tooltip describes cost from the old price. It is replaced when cost is
         ' taken from the new price, matching ReCompute.
@@ -192,17 +180,14 @@ Partial Public Class frmH0315MH
             ToolTip1.SetToolTip(Me.txt掛率, "新原価 = 新売価 × 掛率")
         End If
 
-        intI = 3
-        subMF_Index_Get_その他名(gdtb季節, intI)
+        subMF_Index_Get_その他名(gdtb季節, 3)
 
         If gblnColorNameType = False Then
-            intI = 8
-            subMF_Index_Get_その他名(gdtbColor, intI)
+            subMF_Index_Get_その他名(gdtbColor, 8)
         End If
 
         If gblnSizeNameType = False Then
-            intI = 6
-            subMF_Index_Get_その他名(gdtbSIZE, intI)
+            subMF_Index_Get_その他名(gdtbSIZE, 6)
         End If
 
         If mblnModeASP = False Then
@@ -767,7 +752,7 @@ Partial Public Class frmH0315MH
     Private Sub subSet_MrsPropaty()
 
         With Me.mrsMeisai
-            .AlternatingRowsDefaultCellStyle.GradientColors = New System.Drawing.Color() {System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))}
+            .AlternatingRowsDefaultCellStyle.GradientColors = New System.Drawing.Color() {System.Drawing.Color.FromArgb(192, 255, 255), System.Drawing.Color.FromArgb(192, 255, 255)}
             .AlternatingRowsDefaultCellStyle.GradientDirection = GrapeCity.Win.MultiRow.GradientDirection.Backward
             .AlternatingRowsDefaultCellStyle.GradientStyle = GrapeCity.Win.MultiRow.GradientStyle.Horizontal
             ' Enter moves to the next cell in the grid.

@@ -305,22 +305,17 @@ Module modH0315MH
         gintSTART_Date = gobjCommDB.mintSYSDATE
         gintSTART_Time = gobjCommDB.mintSYSDATE_Time
 
-        Dim obj As clsSYSTM.mclsSYSTM = Nothing
-
-
         '*******************************'
         '　システムマスター取得
         '*******************************'
-        obj = gobjSystem
-
-        Call obj.subシステム_Clear_All()
-        obj.mudtSYSTM(0).mintKAISYA = gintIni会社
-        If obj.fncシステム_get = False Then
+        Call gobjSystem.subシステム_Clear_All()
+        gobjSystem.mudtSYSTM(0).mintKAISYA = gintIni会社
+        If gobjSystem.fncシステム_get = False Then
             Return "システムマスター情報の取得に失敗しました。強制終了します。"
         Else
-            gint端数処理 = obj.mudtSYSTM(0).mintHASU
+            gint端数処理 = gobjSystem.mudtSYSTM(0).mintHASU
             '
-            gintLockDate = obj.mudtSYSTM(0).mintSIRLOCK
+            gintLockDate = gobjSystem.mudtSYSTM(0).mintSIRLOCK
             If gintLockDate > 0 Then
                 ' The stored lock is an 8-digit yyyyMMdd integer. The mask inserts slashes so
                 ' Date.Parse can read it, and a number that is not a real calendar date throws
@@ -343,13 +338,11 @@ Module modH0315MH
                 gstrUnLockTo = CStr(wkDateT)
             End If
 
-            If obj.mudtSYSTM(0).mintSIDENGYO > 0 Then
-                gintMAX仕入伝票行 = obj.mudtSYSTM(0).mintSIDENGYO
+            If gobjSystem.mudtSYSTM(0).mintSIDENGYO > 0 Then
+                gintMAX仕入伝票行 = gobjSystem.mudtSYSTM(0).mintSIDENGYO
             End If
 
         End If
-
-        obj = Nothing
 
 
         '*******************************'
