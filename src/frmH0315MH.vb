@@ -27,11 +27,11 @@ Partial Public Class frmH0315MH
 #End Region
 
 #Region " メンバー変数 "
-    Private mblnFkeyUse() As Boolean = New Boolean(24) {}
+    Private mblnFkeyUse() As Boolean = New Boolean(C_MAX_Fkey) {}
     Private mblnChk_Cancel As Boolean
     Private mblnERR_On As Boolean
     Private mblnFlgUpKey As Boolean
-    Private mctrlKey() As Control = New Control(8) {}
+    Private mctrlKey() As Control = New Control(C_MAX_項目) {}
     Private mblnDoubleAction As Boolean = False
     Private mIniCnnState As System.Data.ConnectionState
 
@@ -232,7 +232,7 @@ Partial Public Class frmH0315MH
         Dim intI As Integer
         '------------------------------------------------------------------------------------------
         'public property    mblnFkeyUse() As Boolean        ' 使用可能Fkey
-        For intI = 1 To 24
+        For intI = 1 To C_MAX_Fkey
             CntFP.mcntFPintF_FUNC(intI) = mblnFkeyUse(intI)
         Next intI
         CntFP.cntsubFP_Disp(1)
@@ -278,19 +278,19 @@ Partial Public Class frmH0315MH
                 End If
 
             End With
-            mblnFkeyUse(1) = True                                   '< F1 > 終了ボタン
-            mblnFkeyUse(3) = True                                   '< F3 > クリアボタン
-            mblnFkeyUse(5) = False                                  '< F5 > 計算ボタン
-            mblnFkeyUse(6) = False                                   '< F6 > 新規ボタン
-            mblnFkeyUse(7) = False
-            mblnFkeyUse(8) = False                                   '< F8 > 削除ボタン
-            mblnFkeyUse(9) = False                                  '< F9 > 印刷ボタン
-            mblnFkeyUse(11) = False                                 '< F11> 検索ボタン
-            mblnFkeyUse(12) = False                                 '< F12> 実行ボタン
-            mblnFkeyUse(13) = True                                  '< F1 >
+            mblnFkeyUse(C_Fkey_F1) = True                                   '< F1 > 終了ボタン
+            mblnFkeyUse(C_Fkey_F3) = True                                   '< F3 > クリアボタン
+            mblnFkeyUse(C_Fkey_F5) = False                                  '< F5 > 計算ボタン
+            mblnFkeyUse(C_Fkey_F6) = False                                   '< F6 > 新規ボタン
+            mblnFkeyUse(C_Fkey_F7) = False
+            mblnFkeyUse(C_Fkey_F8) = False                                   '< F8 > 削除ボタン
+            mblnFkeyUse(C_Fkey_F9) = False                                  '< F9 > 印刷ボタン
+            mblnFkeyUse(C_Fkey_F11) = False                                 '< F11> 検索ボタン
+            mblnFkeyUse(C_Fkey_F12) = False                                 '< F12> 実行ボタン
+            mblnFkeyUse(F担当) = True                                  '< F1 >
             ' The right-hand "mblnModeASP = False" is a comparison, not an assignment, so Shift+F5
             ' is enabled only outside ASP mode.
-            mblnFkeyUse(17) = mblnModeASP = False                                 '< F5 >
+            mblnFkeyUse(F設定) = mblnModeASP = False                                 '< F5 >
 
             subFkey_Function()
             If 0 < Me.mrsMeisai.RowCount Then
@@ -298,7 +298,7 @@ Partial Public Class frmH0315MH
             End If
             ' Clears every detail slot back to zero, which subSet_MeisaiArray relies on for its
             ' quantity default.
-            ReDim gudtMeisai(5)
+            ReDim gudtMeisai(C_SIZE_INIT)
 
         End If
         mblnChk_Cancel = False
@@ -355,7 +355,7 @@ Partial Public Class frmH0315MH
             mblnChk_Cancel = False
             NnsTextBox.NnsTextBox.NnsExitCheckSh = True
         Else                                                        ' Press
-            If 1 = intI Or 3 = intI Or 13 = intI Then
+            If C_Fkey_F1 = intI Or C_Fkey_F3 = intI Or F担当 = intI Then
                 NnsTextBox.NnsTextBox.NnsExitCheckSh = False
                 mblnChk_Cancel = True
             End If
@@ -432,13 +432,13 @@ Partial Public Class frmH0315MH
                     subSetFocus_KeyControl()
                 End If
                 mblnDoubleAction = False
-            Case 13             '<Shift> + <F1> 担当者
+            Case F担当            '<Shift> + <F1> 担当者
                 mblnChk_Cancel = False
                 Call fnc検索ByMasterGet(-14)              'TANTO
                 CntFP.cntsubFP_Disp(1)
                 subSetFocus_KeyControl()
-            Case 15             'Fkｰ無効処理
-            Case 17             'Fkｰ無効処理
+            Case F印刷ｸﾘｱ            'Fkｰ無効処理
+            Case F設定            'Fkｰ無効処理
         End Select
     End Sub
     '==============================================================================================
@@ -628,13 +628,13 @@ Partial Public Class frmH0315MH
             .txtHinban.Tag = KeyCtrl.品番
 
             ' KeyName Setting
-            Me.mctrlKey(2) = .txtSDate
-            Me.mctrlKey(3) = .txtTanto
-            Me.mctrlKey(4) = .txtBiko
-            Me.mctrlKey(5) = .txt値引率
-            Me.mctrlKey(6) = .txt掛率
-            Me.mctrlKey(7) = .txtMaker
-            Me.mctrlKey(8) = .txtHinban
+            Me.mctrlKey(KeyCtrl.処理日付) = .txtSDate
+            Me.mctrlKey(KeyCtrl.担当者) = .txtTanto
+            Me.mctrlKey(KeyCtrl.備考) = .txtBiko
+            Me.mctrlKey(KeyCtrl.値引率) = .txt値引率
+            Me.mctrlKey(KeyCtrl.掛率) = .txt掛率
+            Me.mctrlKey(KeyCtrl.メーカー) = .txtMaker
+            Me.mctrlKey(KeyCtrl.品番) = .txtHinban
         End With
 
         'キーまたは項目の色とフォーカス制御
@@ -718,27 +718,27 @@ Partial Public Class frmH0315MH
             .mcntFPcolFColor(C_Fkey_F12) = Color.DarkGreen
 
             '---- Shift
-            .mcntFPintF_FUNC(13) = True
-            .mcntFPstrL_NAME(13) = "F1 "
-            .mcntFPstrB_NAME(13) = "担当者"
-            .mcntFPcolBColor(13) = Color.LightGray
-            .mcntFPcolFColor(13) = Color.Black
+            .mcntFPintF_FUNC(F担当) = True
+            .mcntFPstrL_NAME(F担当) = "F1 "
+            .mcntFPstrB_NAME(F担当) = "担当者"
+            .mcntFPcolBColor(F担当) = Color.LightGray
+            .mcntFPcolFColor(F担当) = Color.Black
 
-            .mcntFPintF_FUNC(15) = False              'Disabled
-            .mcntFPstrL_NAME(15) = "F3 "
-            .mcntFPstrB_NAME(15) = "印刷ｸﾘｱ"
-            .mcntFPcolBColor(15) = Color.LightPink
-            .mcntFPcolFColor(15) = Color.Red
+            .mcntFPintF_FUNC(F印刷ｸﾘｱ) = False              'Disabled
+            .mcntFPstrL_NAME(F印刷ｸﾘｱ) = "F3 "
+            .mcntFPstrB_NAME(F印刷ｸﾘｱ) = "印刷ｸﾘｱ"
+            .mcntFPcolBColor(F印刷ｸﾘｱ) = Color.LightPink
+            .mcntFPcolFColor(F印刷ｸﾘｱ) = Color.Red
 
-            .mcntFPintF_FUNC(17) = True
-            .mcntFPstrL_NAME(17) = "F5 "
-            .mcntFPstrB_NAME(17) = "設定"
-            .mcntFPcolBColor(17) = Color.LightGray
-            .mcntFPcolFColor(17) = Color.Black
+            .mcntFPintF_FUNC(F設定) = True
+            .mcntFPstrL_NAME(F設定) = "F5 "
+            .mcntFPstrB_NAME(F設定) = "設定"
+            .mcntFPcolBColor(F設定) = Color.LightGray
+            .mcntFPcolFColor(F設定) = Color.Black
 
             ' Copies the enabled state of functions 1 to 24 into the caller's array. Index 0 is
             ' not copied.
-            For intI = 1 To 24
+            For intI = 1 To C_MAX_Fkey
                 blnFkeyUse(intI) = .mcntFPintF_FUNC(intI)
             Next intI
         End With
@@ -812,25 +812,25 @@ Partial Public Class frmH0315MH
         gudt項目Data(1).strName = mXml画面定義.XmlMyPrinter                     ' ﾌﾟﾘﾝﾀｰ名称 
 
         stra = Split(mXml画面定義.Xml処理日付, ",")                          ' 処理日付
-        sub各項目定義変換処理(stra, 2)
+        sub各項目定義変換処理(stra, KeyCtrl.処理日付)
 
         stra = Split(mXml画面定義.Xml担当者, ",")                          ' 担当者
-        sub各項目定義変換処理(stra, 3)
+        sub各項目定義変換処理(stra, KeyCtrl.担当者)
 
         stra = Split(mXml画面定義.Xml備考, ",")                          ' 備考
-        sub各項目定義変換処理(stra, 4)
+        sub各項目定義変換処理(stra, KeyCtrl.備考)
 
         stra = Split(mXml画面定義.Xml値引率, ",")                          ' 値引率
-        sub各項目定義変換処理(stra, 5)
+        sub各項目定義変換処理(stra, KeyCtrl.値引率)
 
         stra = Split(mXml画面定義.Xml掛率, ",")                     ' 掛率
-        sub各項目定義変換処理(stra, 6)
+        sub各項目定義変換処理(stra, KeyCtrl.掛率)
 
         stra = Split(mXml画面定義.Xmlメーカー, ",")                     ' メーカー
-        sub各項目定義変換処理(stra, 7)
+        sub各項目定義変換処理(stra, KeyCtrl.メーカー)
 
         stra = Split(mXml画面定義.Xml品番, ",")                     ' 品番
-        sub各項目定義変換処理(stra, 8)
+        sub各項目定義変換処理(stra, KeyCtrl.品番)
 
     End Sub
 
@@ -861,13 +861,13 @@ Partial Public Class frmH0315MH
     Private Sub sub画面項目セット処理()
 
         With Me
-            subSet画面項目属性(2, .lblSDate, .txtSDate)
-            subSet画面項目属性(3, .lblTantoCD, .txtTanto, .lblTantoNM)
-            subSet画面項目属性(4, .lblBiko, .txtBiko)
-            subSet画面項目属性(5, .lbl値引率CD, .txt値引率, .lblPersent)
-            subSet画面項目属性(6, .lbl掛率CD, .txt掛率, .lblPersent)
-            subSet画面項目属性(7, .lblMakerCD, .txtMaker, Me.lblMakerNM)
-            subSet画面項目属性(8, .lblHinbanCD, .txtHinban)
+            subSet画面項目属性(KeyCtrl.処理日付, .lblSDate, .txtSDate)
+            subSet画面項目属性(KeyCtrl.担当者, .lblTantoCD, .txtTanto, .lblTantoNM)
+            subSet画面項目属性(KeyCtrl.備考, .lblBiko, .txtBiko)
+            subSet画面項目属性(KeyCtrl.値引率, .lbl値引率CD, .txt値引率, .lblPersent)
+            subSet画面項目属性(KeyCtrl.掛率, .lbl掛率CD, .txt掛率, .lblPersent)
+            subSet画面項目属性(KeyCtrl.メーカー, .lblMakerCD, .txtMaker, Me.lblMakerNM)
+            subSet画面項目属性(KeyCtrl.品番, .lblHinbanCD, .txtHinban)
         End With
     End Sub
     '==============================================================================================
@@ -1073,16 +1073,16 @@ Partial Public Class frmH0315MH
 
         ' Indexes 2 to 8 are shared by gudt項目Data, mctrlKey and KeyCtrl. A field is reset when its
         ' init flag is above 0 or when a full reset is asked for.
-        For intI = 2 To 8
+        For intI = KeyCtrl.処理日付 To KeyCtrl.品番
             If gudt項目Data(intI).intInit > 0 Or bln初期化 = True Then
                 mblnChk_Cancel = True
                 Select Case intI
-                    Case 3     'KeyCtrl.担当者
+                    Case KeyCtrl.担当者
                         mctrlKey(intI).Text = glngIni担当者.ToString()
                         Me.lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, glngIni担当者)
-                    Case 5     'KeyCtrl.値引率
+                    Case KeyCtrl.値引率
                         mctrlKey(intI).Text = gudt項目Data(intI).strNewSet
-                    Case 2     'KeyCtrl.処理日付
+                    Case KeyCtrl.処理日付
                         ' A default of 0 leaves the date empty. Any other value fills in today.
                         If fncCheck_CInt(gudt項目Data(intI).strNewSet) = 0 Then
                             mctrlKey(intI).Text = ""
@@ -1103,7 +1103,7 @@ Partial Public Class frmH0315MH
         mblnChk_Cancel = True
         ' Focus goes to the first key field whose focus flag is above 0. If none is set, focus
         ' goes to the remark field.
-        For intI = 2 To 8
+        For intI = KeyCtrl.処理日付 To KeyCtrl.品番
             If gudt項目Data(intI).intFocus > 0 Then
                 mctrlKey(intI).Focus()
                 mblnChk_Cancel = False
@@ -1111,7 +1111,7 @@ Partial Public Class frmH0315MH
             End If
         Next intI
         '無ければ備考
-        mctrlKey(4).Focus()
+        mctrlKey(KeyCtrl.備考).Focus()
         mblnChk_Cancel = False
     End Sub
 
@@ -1119,21 +1119,21 @@ Partial Public Class frmH0315MH
         Dim intI As Integer
         Dim strINP As String = ""
 
-        For intI = 2 To 8
+        For intI = KeyCtrl.処理日付 To KeyCtrl.品番
             ' The remark is optional. The two rate boxes may also be empty, and the loop stops at
             ' the first other empty field.
-            If intI = 4 Then Continue For                       '備考
+            If intI = KeyCtrl.備考 Then Continue For
             If mctrlKey(intI).Text = "" Then
                 Select Case intI
-                    Case 7      'Case KeyCtrl.メーカー
+                    Case KeyCtrl.メーカー
                         strINP = "メーカーの入力がありません"
-                    Case 8      'Case KeyCtrl.品番
+                    Case KeyCtrl.品番
                         strINP = "品番の入力がありません"
-                    Case 3      'Case KeyCtrl.担当者
+                    Case KeyCtrl.担当者
                         strINP = "担当者の入力がありません"
-                    Case 5, 6  '値引率、掛率
+                    Case KeyCtrl.値引率, KeyCtrl.掛率
                         Continue For                    'ひとつでもあればOK
-                    Case 2      'Case KeyCtrl.処理日付
+                    Case KeyCtrl.処理日付
                         strINP = "処理日の入力がありません"
                 End Select
                 Exit For
@@ -1151,18 +1151,18 @@ Partial Public Class frmH0315MH
             ' CInt runs only after the empty check above, so the code box holds a value here.
             If "未登録" = fncGetNM_MyTable(gdtbSIIRE, CInt(Me.txtMaker.Text)) Then
                 strINP = "仕入先の登録がありません"
-                intI = 7
+                intI = KeyCtrl.メーカー
             End If
         Else
             If "未登録" = fncGetNM_MyTable(gdtbMAKER, CInt(Me.txtMaker.Text)) Then
                 strINP = "メーカーの登録がありません"
-                intI = 7
+                intI = KeyCtrl.メーカー
             End If
         End If
 
         If strINP = "" AndAlso "未登録" = fncGetNM_MyTable(gdtbTANTO, CInt(Me.txtTanto.Text)) Then
             strINP = "担当者番号の登録がありません"
-            intI = 3
+            intI = KeyCtrl.担当者
         End If
 
         If strINP <> "" Then
