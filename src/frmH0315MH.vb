@@ -1780,7 +1780,6 @@ Partial Public Class frmH0315MH
     ''' <returns>作成Dataの件数</returns>
     ''' <remarks></remarks>
     Private Function Execute() As Integer
-        Dim intMRow As Integer = 0
         Dim intSaveTenpo As Integer = 0
         Dim intSaveSiire As Integer = 0
         Dim intItemRow As Integer = 0

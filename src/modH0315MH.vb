@@ -10,7 +10,7 @@ Module modH0315MH
     Public gintIni端末 As Integer
     Public gstrIni端末名称 As String
     Public glngIni担当者 As Long
-    Public gintInt複数起動 As Integer
+    Public gintIni複数起動 As Integer
     Public gstrIniオラクル As String
     Public gstrIniCSV_READ_PATH As String
     Public gstrIniCSV_READ_PATHLast As String
@@ -213,7 +213,7 @@ Module modH0315MH
         gintIni端末 = CInt(gobjCommDB.Xml初期設定.Xml端末)
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
-        gintInt複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)    'MDI子画面起動数を取得
+        gintIni複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)    'MDI子画面起動数を取得
         gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
 
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
@@ -568,8 +568,6 @@ Module modH0315MH
     ''' </summary>
     Public Function fncPrint(ByVal CntFP As cntFkeyPanel.cntFkeyPanel,
                                 ByVal strSQL As String) As Boolean
-
-        Dim intCntSheet As Integer = -1
 
         Dim objReport As rptSITZ
         Dim strMsg As String
